@@ -151,6 +151,13 @@ Public Class Form_Terminal
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows a status and its message to the user in the terminal window's title.
+    ''' </summary>
+    Public Sub SetStatus(ByVal strStatus As String, ByVal strMessage As String)
+        Me.Text = strStatus & " - " & strMessage
+    End Sub
+
 #Region "Web Browsers"
 #Region "Web Browser1"
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
