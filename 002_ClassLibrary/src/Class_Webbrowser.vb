@@ -34,7 +34,7 @@ Public Class Class_Webbrowser
 
         strBuffer = Mid(strHtml, 1, InStrRev(strHtml, "\")) & Mid(strBuffer, 1, InStr(strBuffer, "')") - 1)
 
-        objImage = System.Drawing.Image.FromFile(strBuffer)
+        objImage = System.Drawing.Image.FromFile(IO.Path.GetFullPath(strBuffer))
 
         If objImage.Width > 0 Then
             intWidth = objImage.Width

@@ -311,10 +311,10 @@ Public Class Form_Terminal
 
             ' The painted bitmap becomes the form background. Its fuchsia parts are keyed out at
             ' 436.
-            bitScreen.Save(strDirectory & "\_master_terminal.png")
+            bitScreen.Save(IO.Path.GetFullPath(strDirectory & "\_master_terminal.png"))
 
             Me.Visible = True
-            Me.BackgroundImage = Image.FromFile(strDirectory & "\_master_terminal.png")
+            Me.BackgroundImage = Image.FromFile(IO.Path.GetFullPath(strDirectory & "\_master_terminal.png"))
             Me.TransparencyKey = Color.Fuchsia
             Me.Refresh()
 

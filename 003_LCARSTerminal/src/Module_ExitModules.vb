@@ -2,6 +2,7 @@ Module Module_ExitModules
     Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
     Public Sub ExitModules()
         Dim doppelseter(,) As String = GetAllSettings("LCARS Terminal 3.0", "EXIT")
+        If doppelseter Is Nothing Then Exit Sub
         For i As Integer = LBound(doppelseter) To UBound(doppelseter)
             If doppelseter(i, 1) = "0" Then
                 Dim strbooExitModulesThread As String
