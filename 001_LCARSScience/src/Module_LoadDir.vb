@@ -114,9 +114,9 @@ Module Module_LoadDir
         For Each v In arrVars
             arrVars1 = v.Split("=")
             If arrVars1(0) = "science_searchfor" Then strResearchKey = arrVars1(1).Replace("+", " ")
-            ' When present, only the folder last listed by LoadDir is searched. It must equal the
-            ' subfolder's FullName exactly.
-            If arrVars1(0) = "search_current.x" Then strDirectory = strLastDir
+            ' When present, only the folder last listed by LoadDir is searched. Its full path is
+            ' compared with each subfolder's FullName.
+            If arrVars1(0) = "search_current.x" Then strDirectory = Path.GetFullPath(strLastDir)
         Next
 
         If Directory.Exists(strDir) Then

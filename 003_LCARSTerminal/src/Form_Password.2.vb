@@ -6,7 +6,7 @@ Partial Public Class Form_Password
                 Module_Systemcommand.booSecurity = True
                 Me.TextBox_Password.BackColor = Color.Black
                 Form_Terminal.SetStatus("Confirmed", "Password entry accepted.")
-                Me.Hide()
+                Me.Close()
             Else
                 Me.TextBox_Password.BackColor = Color.Red
                 Form_Terminal.SetStatus("UnConfirmed", "Accessdenied - Wrong password.")
@@ -19,7 +19,7 @@ Partial Public Class Form_Password
             Me.TextBox_Password.Text = ""
 
         ElseIf e.KeyCode = Keys.Escape Then
-            Me.Hide()
+            Me.Close()
 
         End If
     End Sub

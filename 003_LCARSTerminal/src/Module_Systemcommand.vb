@@ -19,11 +19,12 @@ Module Module_Systemcommand
             Case "minimize"
                 Form_Terminal.Minimize()
             Case "quit"
-                Form_Quit.ShowDialog()
+                If Form_Quit.ShowDialog() = DialogResult.Abort Then Form_Terminal.Close()
             Case "quit_cancel"
                 Form_Quit.Close()
             Case "quit_exit"
-                Form_Terminal.Close()
+                ' From the quit dialog, the dialog ends with Abort and "quit" closes the frame after it.
+                If Form_Quit.Visible Then Form_Quit.DialogResult = DialogResult.Abort Else Form_Terminal.Close()
                 Return False
             Case "quit_reboot"
                 QuitProgram(1)

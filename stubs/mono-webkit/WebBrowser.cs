@@ -109,7 +109,7 @@ namespace Mono.WebKit
                 if (!s.StartsWith("<"))
                 {
                     if (skip != null) continue;
-                    string text = Regex.Replace(WebUtility.HtmlDecode(s), "\\s+", " ").Trim();
+                    string text = Regex.Replace(WebUtility.HtmlDecode(s), "[ \\t\\r\\n]+", " ").Trim(' ');
                     if (text == "") continue;
                     if (line == null) line = NewLine();
                     line.Controls.Add(link == null ? new Label { Text = text, AutoSize = true, ForeColor = Fore } : NewLink(text, link));
