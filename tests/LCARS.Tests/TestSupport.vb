@@ -61,4 +61,32 @@ Module TestSupport
     Public Function Find(Of T As Control)(ByVal objParent As Control, ByVal strName As String) As T
         Return CType(objParent.Controls.Find(strName, True)(0), T)
     End Function
+
+    ''' <summary>The control of the page shown in the form that carries the text, or Nothing.</summary>
+    Public Function FindText(ByVal objParent As Control, ByVal strText As String) As Control
+        For Each objChild As Control In objParent.Controls
+            If objChild.Text = strText AndAlso Not TypeOf objChild Is TextBox Then Return objChild
+            Dim objFound As Control = FindText(objChild, strText)
+            If objFound IsNot Nothing Then Return objFound
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Clicks the page's link or button with the text, as a user would.</summary>
+    Public Sub Press(ByVal objParent As Control, ByVal strText As String)
+        Dim objControl As Control = FindText(objParent, strText)
+        If TypeOf objControl Is LinkLabel Then
+            Dim objLink As LinkLabel = CType(objControl, LinkLabel)
+            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(objLink, New Object() {New LinkLabelLinkClickedEventArgs(objLink.Links(0))})
+        Else
+            CType(objControl, Button).PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>Types the value into the page's input of that name and presses the button.</summary>
+    Public Sub Submit(ByVal objParent As Control, ByVal strName As String, ByVal strValue As String, ByVal strButton As String)
+        Find(Of TextBox)(objParent, strName).Text = strValue
+        Press(objParent, strButton)
+    End Sub
 End Module
