@@ -38,12 +38,20 @@ Module TestSupport
         Return condition()
     End Function
 
-    ''' <summary>Runs the action and answers each dialog that it opens with the given step.</summary>
+    ''' <summary>Runs the action and answers each dialog that it opens with the given step; a dialog
+    ''' still open after 30 seconds is closed and fails the test.</summary>
     Public Sub WhileDialogs(ByVal action As Action, ByVal answer As Action(Of Form))
         Dim objTimer As New Timer With {.Interval = 200}
         Dim seen As New HashSet(Of Form)
+        Dim dtmEnd As DateTime = DateTime.Now.AddSeconds(30)
+        Dim booStuck As Boolean = False
         AddHandler objTimer.Tick, Sub()
                                       For Each objForm As Form In Application.OpenForms
+                                          If objForm.Modal AndAlso DateTime.Now > dtmEnd Then
+                                              booStuck = True
+                                              objForm.Close()
+                                              Exit For
+                                          End If
                                           If objForm.Modal AndAlso objForm.Visible AndAlso seen.Add(objForm) Then
                                               answer(objForm)
                                               Exit For
@@ -56,6 +64,7 @@ Module TestSupport
         Finally
             objTimer.Dispose()
         End Try
+        Assert.False(booStuck, "a dialog stayed open")
     End Sub
 
     Public Function Find(Of T As Control)(ByVal objParent As Control, ByVal strName As String) As T
