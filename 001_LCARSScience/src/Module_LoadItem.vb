@@ -90,7 +90,7 @@ Module Module_LoadItem
                         ' The first picture is shown initially. Backslashes become slashes for use
                         ' as a src.
                         strMedia = "<img border=0 id='lcarsmedia' src='" & Replace(arrImages(0), "\", "/") & "' />"
-                        For i As Integer = 0 To intImage
+                        For i As Integer = 0 To intImage - 1
                             strMenu = strMenu & "<img style='cursor: pointer;' border=0 src='" & Mid$(strTemplate, 1, InStrRev(strTemplate, "\")) & "type_pic.png' onclick=""document.getElementById('lcarsmedia').src='" & Replace(arrImages(i), "\", "/") & "';"" /> "
                         Next i
                     End If
@@ -98,7 +98,7 @@ Module Module_LoadItem
                     If intSound > 0 Then
                         ' The first sound replaces the default "item.wav".
                         strSound = Replace(arrSounds(0), "\", "/")
-                        For i As Integer = 0 To intSound
+                        For i As Integer = 0 To intSound - 1
                             strMenu = strMenu & "<img style='cursor: pointer;' border=0 src='" & Mid$(strTemplate, 1, InStrRev(strTemplate, "\")) & "type_snd.png' onclick=""playSound('" & Replace(arrSounds(i), "\", "/") & "');"" /> "
                         Next i
                     End If

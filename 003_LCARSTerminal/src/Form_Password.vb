@@ -75,7 +75,7 @@ Public Class Form_Password
 
       End Select
 
-      If strPassword1 <> "" And strPassword1 = GetSetting("LCARS Terminal 3.0", "Default", "Password", "startrek") Then
+      If strPassword1 <> "" And strPassword1 = GetSetting("LCARS Terminal 3.0", "Default", "Password", "") Then
         booSecurity = True
       End If
 

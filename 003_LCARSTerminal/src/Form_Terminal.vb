@@ -215,7 +215,7 @@ Public Class Form_Terminal
                     ' Drops the first 12 characters, the 11-character pane name checked at 370
                     ' plus one separator. Items are separated by semicolons.
                     strTemp = Mid(strstreamTemp, 13).Split(";")
-                    For x As Integer = 0 To strTemp.Length
+                    For x As Integer = 0 To strTemp.Length - 1
                         strItem = Trim(strTemp(x))
                         If strItem <> "" Then
                             Select Case Mid(strItem, 1, 3)
@@ -227,9 +227,9 @@ Public Class Form_Terminal
                                 ' Turns a right margin into a width. Example: form width 1280,
                                 ' left 100, right 20 gives width 1160.
                                 Case "rig" : strC = Me.Width - strA - Trim(Mid(strItem, 7))
-                                Case "wid" : strC = strA + Trim(Mid(strItem, 7))
+                                Case "wid" : strC = Trim(Mid(strItem, 7))
                                 Case "bot" : strD = Me.Height - strB - Trim(Mid(strItem, 8))
-                                Case "hei" : strD = strB + Trim(Mid(strItem, 8))
+                                Case "hei" : strD = Trim(Mid(strItem, 8))
                                 Case "fra" : strE = strDirectory & "/Themes/" & strTheme & "/" & Trim(Mid(strItem, 7))
                             End Select
                         End If
@@ -259,16 +259,16 @@ Public Class Form_Terminal
                     intHeight1 = Me.Height
                     strTemp = Mid(strstreamTemp, 10).Split(";")
 
-                    For x As Integer = 0 To strTemp.Length
+                    For x As Integer = 0 To strTemp.Length - 1
                         strB = Trim(strTemp(x))
                         If strB <> "" Then
                             Select Case Mid(strB, 1, 3)
                                 Case "lef" : intLeft = Trim(Mid(strB, 6))
                                 Case "top" : intTop = Trim(Mid(strB, 5))
                                 Case "rig" : intWidth1 = Me.Width - intLeft - Trim(Mid(strB, 7))
-                                Case "wid" : intWidth1 = intLeft + Trim(Mid(strB, 7))
+                                Case "wid" : intWidth1 = Trim(Mid(strB, 7))
                                 Case "bot" : intHeight1 = Me.Height - intTop - Trim(Mid(strB, 8))
-                                Case "hei" : intHeight1 = intTop + Trim(Mid(strB, 8))
+                                Case "hei" : intHeight1 = Trim(Mid(strB, 8))
                             End Select
                         End If
                     Next x

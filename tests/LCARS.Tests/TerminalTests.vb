@@ -36,6 +36,19 @@ Public Class TerminalTests
         WhileDialogs(Sub() systemCommand("quit", Root), Sub(objDialog) objDialog.BeginInvoke(Sub() Press(objDialog, "EXIT")))
         Assert.True(objFrame.IsDisposed)
         Assert.Equal("False", GetSetting(App, "Default", "Running", ""))
+
+        ' a layout that sizes a pane and the work area with width and height beside their offsets
+        Dim strLayout As String = Path.Combine(Path.GetTempPath(), "lcars-layout")
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(Root, "Themes"), Path.Combine(strLayout, "Themes"), True)
+        File.WriteAllText(Path.Combine(strLayout, "Themes", "Default", "index.htm"), "<html><body><!--" & vbLf &
+            "webbrowser3=left=10;top=70;width=160;height=600;frame=pane_left.htm" & vbLf & "workarea=left=180;top=70;width=900;height=600" & vbLf & "--></body></html>")
+        SaveSetting(App, "Default", "Directory", strLayout)
+        objFrame = Terminal
+        objFrame.Show()
+        Assert.True(Pump(Function() Not objFrame.WebBrowser1.Visible, 8000))
+        Assert.Equal(New Drawing.Rectangle(10, 70, 160, 600), objFrame.WebBrowser3.Bounds)
+        Assert.Equal({"900", "600"}, {"Width", "Height"}.Select(Function(k) GetSetting(App, "Desktop", k, "")).ToArray())
+        objFrame.Close()
     End Sub
 
     <Fact>
@@ -79,7 +92,6 @@ Public Class TerminalTests
     <Fact>
     Public Sub A_secured_command_runs_only_after_the_right_password_on_either_path()
         FreshSettings()
-        SaveSetting(App, "Default", "Password", "secret")
         SaveSetting(App, "Security", "systemcommand(2)", "True")
         File.Delete(Environment.GetEnvironmentVariable("WINSTUB_LOG"))
         Dim intRuns As Integer = 0
@@ -94,22 +106,30 @@ Public Class TerminalTests
                             .Invoke(objDialog, New Object() {objDialog.TextBox_Password, New KeyEventArgs(key)})
                     End Sub
 
-        ' the page's form, checked against Default\Password
+        ' the page's form, checked against Default\Password; none stored opens nothing
+        Ask(Sub(objDialog) Submit(objDialog, "password_code", "startrek", "ENTER"))
+        SaveSetting(App, "Default", "Password", "secret")
         Ask(Sub(objDialog) Submit(objDialog, "password_code", "wrong", "ENTER"))
         Assert.DoesNotContain("date and time", Log())
         Ask(Sub(objDialog) Submit(objDialog, "password_code", "secret", "ENTER"))
         Assert.True(Pump(Function() Log().Contains("date and time")))
 
-        ' the text box, checked against Password\<n> (default "Master"); Escape gives up
+        ' the text box, checked against Password\<n>; none stored opens nothing; Escape gives up
         File.Delete(Environment.GetEnvironmentVariable("WINSTUB_LOG"))
         Ask(Sub(objDialog)
-                Enter(objDialog, "wrong", Keys.Return)
+                Enter(objDialog, "Master", Keys.Return)
+                Enter(objDialog, "", Keys.Return)
                 Assert.True(objDialog.Visible)
                 Enter(objDialog, "", Keys.Escape)
             End Sub)
         Assert.Equal("UnConfirmed - Accessdenied - Wrong password.", Terminal.Text)
         Assert.DoesNotContain("date and time", Log())
-        Ask(Sub(objDialog) Enter(objDialog, "Master", Keys.Return))
+        ' a mistyped code leaves the right one in force
+        SaveSetting(App, "Password", "1", "first")
+        Ask(Sub(objDialog)
+                Enter(objDialog, "wrong", Keys.Return)
+                Enter(objDialog, "first", Keys.Return)
+            End Sub)
         Assert.Equal("Confirmed - Password entry accepted.", Terminal.Text)
         Assert.True(Pump(Function() Log().Contains("date and time")))
         Terminal.Dispose()
