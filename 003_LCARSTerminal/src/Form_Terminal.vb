@@ -77,7 +77,7 @@ Public Class Form_Terminal
         Me.Width = rectOriginalworkarea.Right - Me.Left
         Me.Height = rectOriginalworkarea.Bottom - Me.Top
 
-        ' DesktopResize defaults to True. Writing it back at 250 makes the key exist in the stored
+        ' DesktopResize defaults to True. Writing it back makes the key exist in the stored
         ' settings.
         booSettingdesktopresize = GetSetting("LCARS Terminal 3.0", "Settings" _
                 , "DesktopResize", True)
@@ -123,15 +123,13 @@ Public Class Form_Terminal
 
         ' Make Desktop
         strDesktop = strDirectory & "\Desktop.scf"
-        If True Then
-            ' Rewritten on every load as ASCII, replacing any existing file. The shell command
-            ' toggles the desktop.
-            strTemp = "[Shell]" & vbCr & vbLf & _
-            "Command = 2" & vbCr & vbLf & _
-             "IconFile=explorer.exe,3" & vbCr & vbLf & _
-            "[Taskbar]" & vbCr & vbLf & "Command = ToggleDesktop" & vbCr & vbLf
-            My.Computer.FileSystem.WriteAllText(strDesktop, strTemp, False, System.Text.Encoding.ASCII)
-        End If
+        ' Rewritten on every load as ASCII, replacing any existing file. The shell command
+        ' toggles the desktop.
+        strTemp = "[Shell]" & vbCr & vbLf & _
+        "Command = 2" & vbCr & vbLf & _
+         "IconFile=explorer.exe,3" & vbCr & vbLf & _
+        "[Taskbar]" & vbCr & vbLf & "Command = ToggleDesktop" & vbCr & vbLf
+        My.Computer.FileSystem.WriteAllText(strDesktop, strTemp, False, System.Text.Encoding.ASCII)
         ' End Desktop
 
         TimerScreen.Enabled = True
@@ -172,15 +170,15 @@ Public Class Form_Terminal
         Dim strNav As String
         Dim intWidth As Integer
         Dim intHeight As Integer
-        Dim strstreamTemp As String
+        Dim strLine As String
         Dim strItem As String
-        Dim strstream As StreamReader
+        Dim objReader As StreamReader
         Dim strTemp(5) As String
-        Dim strA As String
-        Dim strB As String
-        Dim strC As String
-        Dim strD As String
-        Dim strE As String
+        Dim strLeft As String
+        Dim strTop As String
+        Dim strWidth As String
+        Dim strHeight As String
+        Dim strFrame As String
         Dim intLeft As Integer
         Dim intTop As Integer
         Dim intWidth1 As Integer
@@ -198,77 +196,77 @@ Public Class Form_Terminal
             intHeight = Me.Height
             bitScreen = New Bitmap(intWidth, intHeight, PixelFormat.Format32bppRgb)
             gScreen = Graphics.FromImage(bitScreen)
-            ' Fuchsia becomes the transparency key at 436, so every pixel not painted black later
-            ' is see-through.
+            ' Fuchsia becomes the transparency key once the frame is drawn, so every pixel not
+            ' painted black later is see-through.
             gScreen.FillRectangle(Brushes.Fuchsia, New Rectangle(0, 0, Me.Width, Me.Height))
 
             ' The layout comes from index.htm on disk, not from the loaded page.
-            strstream = My.Computer.FileSystem.OpenTextFileReader(strDirectory & "\Themes\" & strTheme & "\index.htm")
-            Do While strstream.Peek >= 0
-                strstreamTemp = strstream.ReadLine()
-                If InStr(strstreamTemp, "webbrowser") > 0 Then
-                    strA = ""
-                    strB = ""
-                    strC = ""
-                    strD = ""
-                    strE = ""
-                    ' Drops the first 12 characters, the 11-character pane name checked at 370
+            objReader = My.Computer.FileSystem.OpenTextFileReader(strDirectory & "\Themes\" & strTheme & "\index.htm")
+            Do While objReader.Peek >= 0
+                strLine = objReader.ReadLine()
+                If InStr(strLine, "webbrowser") > 0 Then
+                    strLeft = ""
+                    strTop = ""
+                    strWidth = ""
+                    strHeight = ""
+                    strFrame = ""
+                    ' Drops the first 12 characters, the 11-character pane name checked below
                     ' plus one separator. Items are separated by semicolons.
-                    strTemp = Mid(strstreamTemp, 13).Split(";")
+                    strTemp = Mid(strLine, 13).Split(";")
                     For x As Integer = 0 To strTemp.Length - 1
                         strItem = Trim(strTemp(x))
                         If strItem <> "" Then
                             Select Case Mid(strItem, 1, 3)
                                 ' Each key is cut off with its separator character. "left" and
                                 ' "top" must come before "right" and "bottom", because those are
-                                ' worked out from strA and strB.
-                                Case "lef" : strA = Trim(Mid(strItem, 6))
-                                Case "top" : strB = Trim(Mid(strItem, 5))
+                                ' worked out from strLeft and strTop.
+                                Case "lef" : strLeft = Trim(Mid(strItem, 6))
+                                Case "top" : strTop = Trim(Mid(strItem, 5))
                                 ' Turns a right margin into a width. Example: form width 1280,
                                 ' left 100, right 20 gives width 1160.
-                                Case "rig" : strC = Me.Width - strA - Trim(Mid(strItem, 7))
-                                Case "wid" : strC = Trim(Mid(strItem, 7))
-                                Case "bot" : strD = Me.Height - strB - Trim(Mid(strItem, 8))
-                                Case "hei" : strD = Trim(Mid(strItem, 8))
-                                Case "fra" : strE = strDirectory & "/Themes/" & strTheme & "/" & Trim(Mid(strItem, 7))
+                                Case "rig" : strWidth = Me.Width - strLeft - Trim(Mid(strItem, 7))
+                                Case "wid" : strWidth = Trim(Mid(strItem, 7))
+                                Case "bot" : strHeight = Me.Height - strTop - Trim(Mid(strItem, 8))
+                                Case "hei" : strHeight = Trim(Mid(strItem, 8))
+                                Case "fra" : strFrame = strDirectory & "/Themes/" & strTheme & "/" & Trim(Mid(strItem, 7))
                             End Select
                         End If
                     Next x
 
                     ' Paints the pane's area opaque black so the pane has a solid backing inside
                     ' the transparent frame.
-                    gScreen.FillRectangle(Brushes.Black, New Rectangle(strA, strB, strC, strD))
+                    gScreen.FillRectangle(Brushes.Black, New Rectangle(strLeft, strTop, strWidth, strHeight))
 
                     ' Only these two names get positioned and loaded. Other webbrowser lines still
                     ' have their black area painted.
-                    Select Case Mid(strstreamTemp, 1, 11)
+                    Select Case Mid(strLine, 1, 11)
                         Case "webbrowser2"
-                            WebBrowser2.Left = strA : WebBrowser2.Width = strC : WebBrowser2.Top = strB : WebBrowser2.Height = strD
-                            WebBrowser2.Navigate(strE)
+                            WebBrowser2.Left = strLeft : WebBrowser2.Width = strWidth : WebBrowser2.Top = strTop : WebBrowser2.Height = strHeight
+                            WebBrowser2.Navigate(strFrame)
                         Case "webbrowser3"
-                            WebBrowser3.Left = strA : WebBrowser3.Width = strC : WebBrowser3.Top = strB : WebBrowser3.Height = strD
-                            WebBrowser3.Navigate(strE)
+                            WebBrowser3.Left = strLeft : WebBrowser3.Width = strWidth : WebBrowser3.Top = strTop : WebBrowser3.Height = strHeight
+                            WebBrowser3.Navigate(strFrame)
                     End Select
                 End If
 
                 ' Drops "workarea" and one separator. Missing keys default to the whole form.
-                If InStr(strstreamTemp, "workarea") > 0 Then
+                If InStr(strLine, "workarea") > 0 Then
                     intLeft = 0
                     intTop = 0
                     intWidth1 = Me.Width
                     intHeight1 = Me.Height
-                    strTemp = Mid(strstreamTemp, 10).Split(";")
+                    strTemp = Mid(strLine, 10).Split(";")
 
                     For x As Integer = 0 To strTemp.Length - 1
-                        strB = Trim(strTemp(x))
-                        If strB <> "" Then
-                            Select Case Mid(strB, 1, 3)
-                                Case "lef" : intLeft = Trim(Mid(strB, 6))
-                                Case "top" : intTop = Trim(Mid(strB, 5))
-                                Case "rig" : intWidth1 = Me.Width - intLeft - Trim(Mid(strB, 7))
-                                Case "wid" : intWidth1 = Trim(Mid(strB, 7))
-                                Case "bot" : intHeight1 = Me.Height - intTop - Trim(Mid(strB, 8))
-                                Case "hei" : intHeight1 = Trim(Mid(strB, 8))
+                        strItem = Trim(strTemp(x))
+                        If strItem <> "" Then
+                            Select Case Mid(strItem, 1, 3)
+                                Case "lef" : intLeft = Trim(Mid(strItem, 6))
+                                Case "top" : intTop = Trim(Mid(strItem, 5))
+                                Case "rig" : intWidth1 = Me.Width - intLeft - Trim(Mid(strItem, 7))
+                                Case "wid" : intWidth1 = Trim(Mid(strItem, 7))
+                                Case "bot" : intHeight1 = Me.Height - intTop - Trim(Mid(strItem, 8))
+                                Case "hei" : intHeight1 = Trim(Mid(strItem, 8))
                             End Select
                         End If
                     Next x
@@ -307,10 +305,9 @@ Public Class Form_Terminal
                     End If
                 End If
             Loop
-            strstream.Close()
+            objReader.Close()
 
-            ' The painted bitmap becomes the form background. Its fuchsia parts are keyed out at
-            ' 436.
+            ' The painted bitmap becomes the form background. Its fuchsia parts are keyed out.
             bitScreen.Save(IO.Path.GetFullPath(strDirectory & "\_master_terminal.png"))
 
             Me.Visible = True
@@ -345,7 +342,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -365,7 +361,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -384,7 +379,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -403,7 +397,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -422,7 +415,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -441,7 +433,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -461,7 +452,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -480,7 +470,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -499,7 +488,6 @@ Public Class Form_Terminal
         If strTemp <> "" Then
             e.Cancel = True
             systemCommand(strTemp, strDirectory)
-        Else
         End If
     End Sub
 #End Region
@@ -512,15 +500,15 @@ Public Class Form_Terminal
         ' The minimized state keeps the original work area that Minimize put back.
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
-        Dim test1 As RECT
+        Dim rectCurrentworkarea As RECT
         If booSettingdesktopresize = True Then
-            SystemParametersInfo(SPI_GETWORKAREA, 1, test1, 0)
+            SystemParametersInfo(SPI_GETWORKAREA, 1, rectCurrentworkarea, 0)
             ' If another program or a resolution change altered the work area, the frame's area is
             ' applied again and the form is stretched over the original area.
-            If test1.Left <> rectNewworkarea.Left Or _
-                test1.Top <> rectNewworkarea.Top Or _
-                test1.Right <> rectNewworkarea.Right Or _
-                test1.Bottom <> rectNewworkarea.Bottom Then
+            If rectCurrentworkarea.Left <> rectNewworkarea.Left Or _
+                rectCurrentworkarea.Top <> rectNewworkarea.Top Or _
+                rectCurrentworkarea.Right <> rectNewworkarea.Right Or _
+                rectCurrentworkarea.Bottom <> rectNewworkarea.Bottom Then
                 SystemParametersInfo(SPI_SETWORKAREA, 1, rectNewworkarea, SPIF_SENDCHANGE Or SPIF_UPDATEINIFILE)
                 Me.Left = rectOriginalworkarea.Left
                 Me.Top = rectOriginalworkarea.Top
