@@ -76,13 +76,13 @@ Public Class Form_Main
                 Dim strList As String = Mid(oneline, 10)
 
                 Dim strArray() As String = strList.Split(";")
-                Dim iCounterOffice As Integer
+                Dim iCounter As Integer
 
                 ' "right" and "width" use the left value, and "bottom" and "height" use the top
                 ' value, read so far, so left and top must come first. With a form width of 986,
                 ' left 20 and right 30, the width is 936.
-                For iCounterOffice = 0 To strArray.Length - 1
-                    Dim strOut As String = Trim(strArray(iCounterOffice))
+                For iCounter = 0 To strArray.Length - 1
+                    Dim strOut As String = Trim(strArray(iCounter))
                     If strOut <> "" Then
                         Dim strType As String = Mid(strOut, 1, 3)
                         If strType = "lef" Then
@@ -122,10 +122,10 @@ Public Class Form_Main
                 Dim strList As String = Mid(oneline, 12)
 
                 Dim strArray() As String = strList.Split(";")
-                Dim iCounterOffice As Integer
+                Dim iCounter As Integer
 
-                For iCounterOffice = 0 To strArray.Length - 1
-                    Dim strOut As String = Trim(strArray(iCounterOffice))
+                For iCounter = 0 To strArray.Length - 1
+                    Dim strOut As String = Trim(strArray(iCounter))
                     If strOut <> "" Then
                         Dim strType As String = Mid(strOut, 1, 3)
                         If strType = "lef" Then
@@ -190,20 +190,20 @@ Public Class Form_Main
         ' Pages send commands as "lcars:name?args". For example, "lcars:science_search?abc" gives
         ' the command "science_search" and the argument "abc".
         If Mid(strUrl, 1, 6) = "lcars:" Then
-            Dim strVal1 As String = ""
-            Dim strVal2 As String
+            Dim strAddress As String = ""
+            Dim strCommand As String
 
-            strVal2 = Mid(strUrl, 7)
-            If InStr(strVal2, "?") <> 0 Then
-                strVal1 = Mid(strVal2, InStr(strVal2, "?") + 1)
-                strVal2 = Mid(strVal2, 1, InStr(strVal2, "?") - 1)
+            strCommand = Mid(strUrl, 7)
+            If InStr(strCommand, "?") <> 0 Then
+                strAddress = Mid(strCommand, InStr(strCommand, "?") + 1)
+                strCommand = Mid(strCommand, 1, InStr(strCommand, "?") - 1)
             End If
 
             ' Cancelled so the browser does not try to open the custom scheme itself.
             e.Cancel = True
 
 
-            Select Case strVal2
+            Select Case strCommand
                 Case "science_exit"
                     ' Writes the same "2" the timer path writes, so the launcher sees one closed
                     ' state either way.
@@ -216,7 +216,7 @@ Public Class Form_Main
                     ' Drops the first four characters of the argument before adding it to the
                     ' database path. The template sits beside the list frame page, with
                     ' ".template" added.
-                    strList = LoadDir(strDirectory & "\database\" & Mid(strVal1, 5), strUrlList & ".template")
+                    strList = LoadDir(strDirectory & "\database\" & Mid(strAddress, 5), strUrlList & ".template")
                     strFile = strDirectory & "\Themes\" & strTheme & "\science\_tmplist.htm"
 
                     ' Load and search both overwrite the same _tmplist.htm in the theme folder.
@@ -229,7 +229,7 @@ Public Class Form_Main
                     Dim strList As String
                     Dim strFile As String
 
-                    strList = SearchDir(strVal1, strDirectory & "\database\", strUrlList & ".template")
+                    strList = SearchDir(strAddress, strDirectory & "\database\", strUrlList & ".template")
                     strFile = strDirectory & "\Themes\" & strTheme & "\science\_tmplist.htm"
 
                     My.Computer.FileSystem.WriteAllText(strFile, strList, False, System.Text.Encoding.UTF8)
@@ -251,29 +251,29 @@ Public Class Form_Main
         Dim strUrl As String = e.Url.ToString
 
         If Mid(strUrl, 1, 6) = "lcars:" Then
-            Dim strVal1 As String = ""
-            Dim strVal2 As String
+            Dim strAddress As String = ""
+            Dim strCommand As String
 
-            strVal2 = Mid(strUrl, 7)
-            If InStr(strVal2, "?") <> 0 Then
-                strVal1 = Mid(strVal2, InStr(strVal2, "?") + 1)
-                strVal2 = Mid(strVal2, 1, InStr(strVal2, "?") - 1)
+            strCommand = Mid(strUrl, 7)
+            If InStr(strCommand, "?") <> 0 Then
+                strAddress = Mid(strCommand, InStr(strCommand, "?") + 1)
+                strCommand = Mid(strCommand, 1, InStr(strCommand, "?") - 1)
             End If
 
             e.Cancel = True
 
 
-            Select Case strVal2
+            Select Case strCommand
                 ' Only the list pane handles "science_item". The result always goes to the detail
                 ' pane.
                 Case "science_item"
-                    Dim strList1 As String
-                    Dim strList2 As String
+                    Dim strList As String
+                    Dim strFile As String
 
-                    strList1 = LoadItem(strVal1, strDirectory & "\Themes\" & strTheme & "\science\detailview.htm.template", strDirectory)
-                    strList2 = strDirectory & "\Themes\" & strTheme & "\science\_tmpview.htm"
+                    strList = LoadItem(strAddress, strDirectory & "\Themes\" & strTheme & "\science\detailview.htm.template", strDirectory)
+                    strFile = strDirectory & "\Themes\" & strTheme & "\science\_tmpview.htm"
 
-                    My.Computer.FileSystem.WriteAllText(strList2, strList1, False, System.Text.Encoding.UTF8)
+                    My.Computer.FileSystem.WriteAllText(strFile, strList, False, System.Text.Encoding.UTF8)
 
                     WebBrowser3.Navigate(strDirectory & "\Themes\" & strTheme & "\science\_tmpview.htm?date" & Format(DateTime.Now, "yyyyMMddHHmmss"))
 
