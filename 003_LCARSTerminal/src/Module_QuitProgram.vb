@@ -8,10 +8,10 @@ Module Module_QuitProgram
     Const SE_SHUTDOWN_NAME = "SeShutdownPrivilege"
 
     <StructLayout(LayoutKind.Sequential, Pack:=1)> _
-    Friend Structure Luid
-        Dim Count As Integer
-        Dim LowPart As Long
-        Dim Attr As Integer
+    Friend Structure TOKEN_PRIVILEGES
+        Dim PrivilegeCount As Integer
+        Dim Luid As Long
+        Dim Attributes As Integer
     End Structure
 
     Public Const EWX_LOGOFF = &H0
@@ -22,7 +22,7 @@ Module Module_QuitProgram
     Public Const EWX_FORCEIFHUNG = &H10
 
 #End Region
-#Region "Form stuff"
+#Region "Win32 functions"
     <DllImport("kernel32.dll", ExactSpelling:=True)> _
     Public Function GetCurrentProcess() As IntPtr
     End Function
@@ -41,7 +41,7 @@ Module Module_QuitProgram
     Friend Declare Function AdjustTokenPrivileges Lib "advapi32.dll" ( _
         ByVal htok As IntPtr, _
         ByVal disall As Boolean, _
-        ByRef newst As Luid, _
+        ByRef newst As TOKEN_PRIVILEGES, _
         ByVal len As Integer, _
         ByVal prev As IntPtr, _
         ByVal relen As IntPtr) As Boolean
@@ -56,12 +56,12 @@ Module Module_QuitProgram
         hproc = GetCurrentProcess()
         OpenProcessToken(hproc, TOKEN_ADJUST_PRIVILEGES Or TOKEN_QUERY,
             tokenhandle)
-        Dim MyLuid As Luid
-        MyLuid.Count = 1
-        MyLuid.LowPart = 0
-        MyLuid.Attr = SE_PRIVILEGE_ENABLED
-        LookupPrivilegeValue(Nothing, SE_SHUTDOWN_NAME, MyLuid.LowPart)
-        AdjustTokenPrivileges(tokenhandle, False, MyLuid, 0, Nothing, Nothing)
+        Dim tokenprivileges As TOKEN_PRIVILEGES
+        tokenprivileges.PrivilegeCount = 1
+        tokenprivileges.Luid = 0
+        tokenprivileges.Attributes = SE_PRIVILEGE_ENABLED
+        LookupPrivilegeValue(Nothing, SE_SHUTDOWN_NAME, tokenprivileges.Luid)
+        AdjustTokenPrivileges(tokenhandle, False, tokenprivileges, 0, Nothing, Nothing)
         ExitWindowsEx(flg, 0)
     End Sub
 
