@@ -3,10 +3,10 @@ Public Class Class_Webbrowser
     ''' <summary>
     ''' Both flags are set only on the first completed document; later calls leave them as they are.
     ''' </summary>
-    Public Sub DocumentCompleted(ByRef booStartup As Boolean, ByRef webBrowser As Boolean)
+    Public Sub DocumentCompleted(ByRef booStartup As Boolean, ByRef booVisible As Boolean)
         If booStartup = False Then
             booStartup = True
-            webBrowser = True
+            booVisible = True
         End If
     End Sub
 

@@ -14,7 +14,7 @@ Public Class Form_About
     Dim strDirectory As String = objSettings.strDirectory
     Dim strTheme As String = objSettings.strTheme
 
-    ' termine path for default webpage
+    ' determine path for default webpage
     Dim myUrl As String = strDirectory & "\Themes\" & strTheme & "\terminal\about.htm"
 
     ' set size
@@ -94,7 +94,6 @@ Public Class Form_About
             Dim strDate2 As String = Mid(strdate, 7, 2) & "-" & MonthName(CLng(Mid(strdate, 5, 2))) & "-" & Mid(strdate, 1, 4)
             Dim d As Object
             d = CDate(strDate2)
-            Dim x As Long = Val(strdate)
             strdate = Format(d, "dd MMMM yyyy")
             MsgBox("Registered to: " & strsName & vbCrLf _
                    & "Date: " & strdate, vbOKOnly + vbInformation, "LCARS Terminal")

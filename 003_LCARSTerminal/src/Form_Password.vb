@@ -14,7 +14,7 @@ Public Class Form_Password
     Dim strDirectory As String = objSettings.strDirectory
     Dim strTheme As String = objSettings.strTheme
 
-    ' termine path for default webpage
+    ' determine path for default webpage
     Dim myUrl As String = strDirectory & "\Themes\" & strTheme & "\terminal\password.htm"
 
     ' set size

@@ -11,7 +11,7 @@ Public Class Form_Passwordinit
     Dim strDirectory As String = objSettings.strDirectory
     Dim strTheme As String = objSettings.strTheme
 
-    ' termine path for default webpage
+    ' determine path for default webpage
     Dim myUrl As String = strDirectory & "\Themes\" & strTheme & "\terminal\password_init.htm"
 
     ' set size

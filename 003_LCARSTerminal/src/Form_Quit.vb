@@ -14,7 +14,7 @@ Public Class Form_Quit
     Dim strDirectory As String = objSettings.strDirectory
     Dim strTheme As String = objSettings.strTheme
 
-    ' termine path for default webpage
+    ' determine path for default webpage
     Dim myUrl As String = strDirectory & "\Themes\" & strTheme & "\terminal\quit.htm"
 
     ' set size
@@ -43,8 +43,7 @@ Public Class Form_Quit
     Dim strAddress As String = objWebBrowser.Navigating(e.Url.ToString)
 
     ' test results
-    If strAddress = "" Then
-    Else
+    If strAddress <> "" Then
 
       ' get directory and theme
       Dim objSettings As New Class_Settings
